@@ -1,0 +1,15 @@
+Public Class frmMain
+
+    ''' <summary>
+    ''' 対象ファイルを処理先フォルダに暗号化します。
+    ''' </summary>
+    Private Sub btnEncrypt_Click(sender As Object, e As EventArgs) Handles btnEncrypt.Click
+        Try
+            Dim outputPath As String = Path.Combine(txtFolder.Text, Path.GetFileName(txtFile.Text) & ".enc")
+            Comment.Text = AESCrypto.EncryptFile(txtFile.Text, outputPath, txtPassword.Text) & " に暗号化しました."
+        Catch ex As Exception
+            Comment.Text = ex.Message
+        End Try
+    End Sub
+
+End Class
