@@ -140,6 +140,7 @@ Public Class AESCrypto
                             ' 復号コピー
                             Using outputFs As New FileStream(outputPath, FileMode.Create, FileAccess.Write)
                                 frmMain.Comment.Text = "処理先フォルダに復号化したファイルを書込み中です. (少し時間がかかります)"
+                                frmMain.Comment.Refresh()
                                 cs.CopyTo(outputFs)
                             End Using
                         End Using

@@ -12,4 +12,16 @@ Public Class frmMain
         End Try
     End Sub
 
+    ''' <summary>
+    ''' 暗号ファイルを処理先フォルダに元のファイル名で復号化します。
+    ''' </summary>
+    Private Sub btnDecrypt_Click(sender As Object, e As EventArgs) Handles btnDecrypt.Click
+        Try
+            AESCrypto.DecryptFile(txtFile.Text, txtFolder.Text, txtPassword.Text)
+            Comment.Text = DecryptFl & " に復号化しました."
+        Catch ex As Exception
+            Comment.Text = If(ErrMsg = "", ex.Message, ErrMsg)
+        End Try
+    End Sub
+
 End Class

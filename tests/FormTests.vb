@@ -50,4 +50,21 @@ Public Class FormTests
         Assert.Empty(Directory.GetFiles(dir))
     End Sub
 
+    <Fact>
+    Public Sub DecryptRestoresOriginal()
+        Dim enc = Encrypt("b.txt", "The quick brown fox jumps over the lazy dog.")
+        Dim restored = Path.Combine(Directory.CreateDirectory(Path.Combine(dir, "dec")).FullName, "b.txt")
+        Assert.Equal(restored & " に復号化しました.", Click(f.btnDecrypt, enc, Path.Combine(dir, "dec"), "pw"))
+        Assert.Equal(File.ReadAllBytes(Path.Combine(dir, "b.txt")), File.ReadAllBytes(restored))
+    End Sub
+
+    <Fact>
+    Public Sub DecryptErrorsShowMessage()
+        Dim enc = Encrypt("c.txt", "The quick brown fox jumps over the lazy dog.")
+        Assert.Equal("パスワードが違います.", Click(f.btnDecrypt, enc, dir, "wrong"))
+        Assert.Equal("暗号ファイルではありません.", Click(f.btnDecrypt, Path.Combine(dir, "c.txt"), dir, "pw"))
+        Assert.Equal("処理先に復号化後の同名ファイルが存在します.", Click(f.btnDecrypt, enc, dir, "pw"))
+        Assert.Equal("The quick brown fox jumps over the lazy dog.", File.ReadAllText(Path.Combine(dir, "c.txt")))
+    End Sub
+
 End Class
