@@ -24,4 +24,15 @@ Public Class frmMain
         End Try
     End Sub
 
+    ''' <summary>
+    ''' 暗号ファイルに保存された元のファイル名を表示します。
+    ''' </summary>
+    Private Sub btnOrgName_Click(sender As Object, e As EventArgs) Handles btnOrgName.Click
+        Try
+            Comment.Text = "元ファイル名: " & AESCrypto.GetOriginalFileName(txtFile.Text, txtPassword.Text)
+        Catch ex As Exception
+            Comment.Text = If(ErrMsg = "", ex.Message, ErrMsg)
+        End Try
+    End Sub
+
 End Class

@@ -67,4 +67,11 @@ Public Class FormTests
         Assert.Equal("The quick brown fox jumps over the lazy dog.", File.ReadAllText(Path.Combine(dir, "c.txt")))
     End Sub
 
+    <Fact>
+    Public Sub OriginalNameShown()
+        Dim enc = Encrypt("報告書.txt", "本文")
+        Assert.Equal("元ファイル名: 報告書.txt", Click(f.btnOrgName, enc, "", "pw"))
+        Assert.Equal("パスワードが違います.", Click(f.btnOrgName, enc, "", "wrong"))
+    End Sub
+
 End Class
